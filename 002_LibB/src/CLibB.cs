@@ -1,0 +1,52 @@
+namespace LibB
+{
+    public class CLibB
+    {
+        protected string m_chaineB;
+        protected int m_cptB;
+
+        public CLibB()
+        {
+            m_chaineB = "InitialB";
+            m_cptB = 8264;
+        }
+
+        /// <summary>
+        /// Joins text and counter with one space, so defaults give "InitialB 8264"; a null ChaineB
+        /// concatenates as empty, giving " 8264".
+        /// </summary>
+        public string TestB()
+        {
+            string chaine = m_chaineB + " " + m_cptB.ToString();
+            return chaine;
+        }
+
+        public int CptB
+        {
+            get
+            {
+                int retVal = m_cptB;
+                return retVal;
+            }
+
+            set
+            {
+                m_cptB = value;
+            }
+        }
+        public string ChaineB
+        {
+            get
+            {
+                string retVal = m_chaineB;
+                return retVal;
+            }
+
+            set
+            {
+                m_chaineB = value;
+            }
+        }
+
+    }
+}
