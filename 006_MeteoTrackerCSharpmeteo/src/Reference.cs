@@ -11,19 +11,19 @@ namespace Meteo_Tracker_CSharp.meteo {
     /// SOAP client proxy for the MeteoInfo service. Binding name and namespace must match the
     /// service's WSDL, or requests will not be routed to the right operation.
     /// </summary>
-    [System.Web.Services.WebServiceBindingAttribute(Name="MeteoInfoSoap", Namespace="http://tempuri.org/")]
+    [System.Web.Services.WebServiceBindingAttribute(Name="MeteoInfoSoap", Namespace="http://Météo")]
     public class MeteoInfo : System.Web.Services.Protocols.SoapHttpClientProtocol {
         
         [System.Diagnostics.DebuggerStepThroughAttribute()]
         public MeteoInfo() {
             // Default endpoint is a local host; set Url before calling to reach another server.
-            this.Url = "http://localhost/meteo/meteoinfo.asmx";
+            this.Url = "http://localhost/Meteo/MeteoInfo.asmx";
         }
         
         /// <summary>
         /// The SOAP action and Literal/Wrapped style must match the server, or the call faults.
         /// </summary>
-        [System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://tempuri.org/WeatherInfo", Use=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)]
+        [System.Web.Services.Protocols.SoapDocumentMethodAttribute("http://Météo/WeatherInfo", Use=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)]
         [System.Diagnostics.DebuggerStepThroughAttribute()]
         public MeteoCenter WeatherInfo(double Longitude, double Latitude, bool ReturnMap) {
             // Argument order must follow the WSDL operation's parameter order.
@@ -84,6 +84,8 @@ namespace Meteo_Tracker_CSharp.meteo {
         public string CoucherSoleil;
         
         public string FormattedData;
+        
+        public string FormattedHTMLData;
         
         public string WeatherMap;
     }

@@ -18,17 +18,16 @@ namespace gps
 		private System.Data.DataSet GPSds = new DataSet("GPS");
 
 		public Common() {
-			m_AppPath = System.Web.HttpContext.Current.Request.PhysicalApplicationPath.ToUpper();
+			// Backslashes become slashes, a separator on every system, and the suffix checks ignore
+			// case, so they match any casing of the Debug, Release and Bin folders.
+			m_AppPath = System.Web.HttpContext.Current.Request.PhysicalApplicationPath.Replace('\\', '/');
+			if (m_AppPath.EndsWith("/DEBUG", StringComparison.OrdinalIgnoreCase)) m_AppPath=m_AppPath.Substring(0,m_AppPath.Length-"/DEBUG".Length);
+			else if (m_AppPath.EndsWith("/RELEASE", StringComparison.OrdinalIgnoreCase)) m_AppPath=m_AppPath.Substring(0,m_AppPath.Length-"/RELEASE".Length);
 
-			// The physical path was upper-cased first, so these suffix checks match any casing of
-			// the Debug, Release and Bin folders.
-			if (m_AppPath.EndsWith("\\DEBUG")) m_AppPath=m_AppPath.Substring(0,m_AppPath.Length-"\\DEBUG".Length);
-			else if (m_AppPath.EndsWith("\\RELEASE")) m_AppPath=m_AppPath.Substring(0,m_AppPath.Length-"\\RELEASE".Length);
-
-			if (m_AppPath.EndsWith("\\BIN")) m_AppPath = m_AppPath.Substring(0,m_AppPath.Length-"\\BIN".Length);
-			// The data path is built by appending to this, so it must end in a backslash.
-			if (! m_AppPath.EndsWith("\\")) m_AppPath += "\\";
-			m_DataPath = m_AppPath + "Data\\";
+			if (m_AppPath.EndsWith("/BIN", StringComparison.OrdinalIgnoreCase)) m_AppPath = m_AppPath.Substring(0,m_AppPath.Length-"/BIN".Length);
+			// The data path is built by appending to this, so it must end in a slash.
+			if (! m_AppPath.EndsWith("/")) m_AppPath += "/";
+			m_DataPath = m_AppPath + "Data/";
  
 			ReadCenterInfo();
 		}
@@ -120,9 +119,10 @@ namespace gps
 		public GPSCenter GetGPSLonLat(double Longitude, double Latitude) {
 			GPSCenter godzilla = new GPSCenter();
 
-			// This finds only rows whose coordinates equal the arguments exactly; any other point
-			// drops through to the nearest-town search.
-			GPSds.Tables["GPS"].DefaultView.RowFilter = string.Format("Lon={0} and Lat={1}", Longitude, Latitude);
+			// This finds only rows whose coordinates equal the arguments exactly, compared as text in
+			// the file's own number form (the columns are text); any other point drops through to
+			// the nearest-town search.
+			GPSds.Tables["GPS"].DefaultView.RowFilter = string.Format("Lon='{0}' and Lat='{1}'", Longitude, Latitude);
 			if (GPSds.Tables["GPS"].DefaultView.Count > 0) {
 				godzilla.Ville = GPSds.Tables["GPS"].DefaultView[0]["Nom"].ToString();
 				godzilla.Departement = GPSds.Tables["GPS"].DefaultView[0]["Dept"].ToString();
@@ -147,7 +147,6 @@ namespace gps
 			// Starts far above any distance on Earth, so the first row read always becomes the
 			// current best.
 			double mindist = 100000000000.0;
-			string FormattedData;
 
 			foreach (DataRow dr in GPSds.Tables["GPS"].Rows) {  
 				latitude = Convert.ToDouble(dr["Lat"], locCulture) * Math.PI / 180;
@@ -165,7 +164,7 @@ namespace gps
 					godzilla.Coord.ZipCode = dr["CP"].ToString();
 					godzilla.Coord.Latitude = Convert.ToDouble(dr["Lat"], locCulture);
 					godzilla.Coord.Longitude = Convert.ToDouble(dr["Lon"], locCulture);
-					FormattedData = string.Format("{0} {1}\n", godzilla.Coord.ZipCode, godzilla.Ville);
+					string FormattedData = string.Format("{0} {1}\n", godzilla.Coord.ZipCode, godzilla.Ville);
 					FormattedData += string.Format("Longitude : {0}\n", godzilla.Coord.Longitude.ToString());
 					FormattedData += string.Format("Latitude : {0}\n", godzilla.Coord.Latitude.ToString());
 					FormattedData += string.Format("Département : {0}\n", godzilla.Departement);

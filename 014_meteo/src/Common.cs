@@ -41,23 +41,24 @@ namespace meteo
 
         public Common()
         {
-            // Upper-cased so the suffix checks below match regardless of case. A trailing DEBUG or
-            // RELEASE folder is stripped first, then BIN, so a path ending in BIN\DEBUG comes back
-            // to the application root.
-            m_AppPath = System.Web.HttpContext.Current.Request.PhysicalApplicationPath.ToUpper();
-            if (m_AppPath.EndsWith("\\DEBUG"))
-                m_AppPath = m_AppPath.Substring(0, m_AppPath.Length - "\\DEBUG".Length);
-            else if (m_AppPath.EndsWith("\\RELEASE"))
-                m_AppPath = m_AppPath.Substring(0, m_AppPath.Length - "\\RELEASE".Length);
-            if (m_AppPath.EndsWith("\\BIN"))
-                m_AppPath = m_AppPath.Substring(0, m_AppPath.Length - "\\BIN".Length);
+            // Backslashes become slashes, a separator on every system (libgdiplus, which opens the
+            // maps, takes no other), and the suffix checks ignore case. A trailing DEBUG or RELEASE
+            // folder is stripped first, then BIN, so a path ending in BIN/DEBUG comes back to the
+            // application root.
+            m_AppPath = System.Web.HttpContext.Current.Request.PhysicalApplicationPath.Replace('\\', '/');
+            if (m_AppPath.EndsWith("/DEBUG", StringComparison.OrdinalIgnoreCase))
+                m_AppPath = m_AppPath.Substring(0, m_AppPath.Length - "/DEBUG".Length);
+            else if (m_AppPath.EndsWith("/RELEASE", StringComparison.OrdinalIgnoreCase))
+                m_AppPath = m_AppPath.Substring(0, m_AppPath.Length - "/RELEASE".Length);
+            if (m_AppPath.EndsWith("/BIN", StringComparison.OrdinalIgnoreCase))
+                m_AppPath = m_AppPath.Substring(0, m_AppPath.Length - "/BIN".Length);
 
-            // Guarantees exactly one trailing backslash, so Images\ and Data\ are appended as
+            // Guarantees exactly one trailing slash, so Images/ and Data/ are appended as
             // subfolders.
-            if (!m_AppPath.EndsWith("\\"))
-                m_AppPath = m_AppPath + "\\";
-            m_ImgPath = m_AppPath + "Images\\";
-            m_DataPath = m_AppPath + "Data\\";
+            if (!m_AppPath.EndsWith("/"))
+                m_AppPath = m_AppPath + "/";
+            m_ImgPath = m_AppPath + "Images/";
+            m_DataPath = m_AppPath + "Data/";
 
             // The data file is loaded on every construction. MeteoInfo creates one Common per
             // service instance, so each request reads Meteo.xml again.
@@ -97,8 +98,8 @@ namespace meteo
             PointMeteo.Latitude = Latitude;
 
             // This changes the shared DefaultView filter of the table, which GetPictureLonLat also
-            // sets.
-            Meteods.Tables["Météo"].DefaultView.RowFilter = string.Format("Lon={0} and Lat={1}", Longitude, Latitude);
+            // sets. The columns are text, so the coordinates are compared as text.
+            Meteods.Tables["Météo"].DefaultView.RowFilter = string.Format("Lon='{0}' and Lat='{1}'", Longitude, Latitude);
             if (Meteods.Tables["Météo"].DefaultView.Count > 0)
             {
                 PointMeteo.Longitude = Convert.ToDouble(Meteods.Tables["Météo"].DefaultView[0]["Lon"], locCulture);
@@ -201,7 +202,7 @@ namespace meteo
         {
             if ((Longitude != 0) && (Latitude != 0))
             {
-                Meteods.Tables["Météo"].DefaultView.RowFilter = string.Format("Lon={0} and Lat={1}", Longitude, Latitude);
+                Meteods.Tables["Météo"].DefaultView.RowFilter = string.Format("Lon='{0}' and Lat='{1}'", Longitude, Latitude);
 
                 if (Meteods.Tables["Météo"].DefaultView.Count > 0)
                 {
