@@ -6,7 +6,7 @@ root=$(cd "$(dirname "$0")/.." && pwd)
 run=$root/web/run
 mkdir -p "$run/tmp"
 # The stand-in answers as an HTTP proxy for www.lachainemeteo.com and shop.barnesandnoble.com.
-nohup mono "$root/stubs/OutsideSites/bin/OutsideSites.exe" 127.0.0.1:8099 > "$run/outsidesites.log" 2>&1 &
+nohup mono "$root/stubs/OutsideSites/bin/OutsideSites.exe" 8099 > "$run/outsidesites.log" 2>&1 &
 echo $! > "$run/outsidesites.pid"
 export http_proxy=http://127.0.0.1:8099/ no_proxy=localhost,127.0.0.1
 nohup fastcgi-mono-server4 \

@@ -17,13 +17,14 @@ class Program
         var villes = Read(Path.Combine(dir, "villes.txt"));
         var livres = Read(Path.Combine(dir, "livres.txt"));
         var listener = new HttpListener();
-        listener.Prefixes.Add("http://" + (args.Length > 0 ? args[0] : "127.0.0.1:8099") + "/");
+        listener.Prefixes.Add("http://*:" + (args.Length > 0 ? args[0] : "8099") + "/");
         listener.Start();
         while (true)
         {
             HttpListenerContext ctx = listener.GetContext();
             string page = null;
-            string path = ctx.Request.Url.AbsolutePath.ToLowerInvariant();
+            // Like the real servers, doubled slashes are taken as one (Mono's proxy classes send "//booksearch").
+            string path = ctx.Request.Url.AbsolutePath.ToLowerInvariant().Replace("//", "/");
             string[] row;
             if (path == "/locale.asp" && villes.TryGetValue(ctx.Request.QueryString["CodeVille"] ?? "", out row))
                 page = WeatherPage(row);
