@@ -153,7 +153,7 @@ namespace TestExcComponentVB
 				// the two calls must stay paired.
 				ProjectData.SetProjectError(ee);
 				Exception exc = ee;
-				Interaction.MsgBox(exc.Message, MsgBoxStyle.OKOnly, null);
+				Interaction.MsgBox(exc.Message, MsgBoxStyle.OkOnly, null);
 				ProjectData.ClearProjectError();
 			}
 		}

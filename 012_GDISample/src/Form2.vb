@@ -34,7 +34,6 @@ Public Class Form2
 
     <STAThread()> _
     Public Shared Sub Main()
-        System.Threading.Thread.CurrentThread.ApartmentState = System.Threading.ApartmentState.STA
 
         Application.Run(New Form2)
     End Sub
