@@ -2,13 +2,6 @@ Imports GDISample
 
 ' Each button of the GDI+ sample, run with the sample's fonts.conf (FONTCONFIG_FILE).
 Public Class GDISampleTests
-    Private Shared Function Open() As Form2
-        Dim form As New Form2()
-        form.Show()
-        Application.DoEvents()
-        Return form
-    End Function
-
     Private Shared Function Code(form As Form2) As String
         Return Ui.Get(Of RichTextBox)(form, "code").Text
     End Function
@@ -21,7 +14,7 @@ Public Class GDISampleTests
 
     <Fact>
     Public Sub OpacityFontAndRegionToggle()
-        Dim form As Form2 = Open()
+        Dim form As Form2 = Ui.Open(Of Form2)()
         Try
             Ui.Click(form, "Button1")
             Assert.Equal(0.5, form.Opacity)
@@ -60,7 +53,7 @@ Public Class GDISampleTests
 
     <Fact>
     Public Sub GradientAndTextModesPaint()
-        Dim form As Form2 = Open()
+        Dim form As Form2 = Ui.Open(Of Form2)()
         Try
             Ui.Click(form, "Button4")
             Assert.Contains("LinearGradientBrush(rectForm, Color.Red, Color.Blue", Code(form))
@@ -85,7 +78,7 @@ Public Class GDISampleTests
 
     <Fact>
     Public Sub FadeInAndCustomButton()
-        Dim form As Form2 = Open()
+        Dim form As Form2 = Ui.Open(Of Form2)()
         Try
             Ui.Click(form, "Button6")
             Assert.Equal(1.0, form.Opacity)

@@ -2,16 +2,9 @@ Imports Meteo_Tracker_VB
 
 ' The weather tracker against the running host (/GPS and /Meteo).
 Public Class MeteoTrackerVBTests
-    Private Shared Function Open() As Form1
-        Dim form As New Form1()
-        form.Show()
-        Application.DoEvents()
-        Return form
-    End Function
-
     <Fact>
     Public Sub StartFadesInAndListsTheTowns()
-        Dim form As Form1 = Open()
+        Dim form As Form1 = Ui.Open(Of Form1)()
         Try
             Assert.Equal(1.0, form.Opacity)
             Dim towns = Ui.Get(Of ComboBox)(form, "ComboBox1").Items.Cast(Of Object)().Select(Function(v) v.ToString())
@@ -24,7 +17,7 @@ Public Class MeteoTrackerVBTests
 
     <Fact>
     Public Sub MeteoShowsTheTownsGpsTextWeatherAndMap()
-        Dim form As Form1 = Open()
+        Dim form As Form1 = Ui.Open(Of Form1)()
         Try
             Ui.Get(Of ComboBox)(form, "ComboBox1").SelectedIndex = 6
             Ui.Click(form, "Button1")
@@ -39,7 +32,7 @@ Public Class MeteoTrackerVBTests
 
     <Fact>
     Public Sub MeteoNamesATownTheServiceDoesNotKnow()
-        Dim form As Form1 = Open()
+        Dim form As Form1 = Ui.Open(Of Form1)()
         Try
             Ui.Get(Of ComboBox)(form, "ComboBox1").Text = "Atlantis"
             Ui.Click(form, "Button1")

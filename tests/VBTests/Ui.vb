@@ -12,6 +12,13 @@ Module Ui
         Return CType(o.GetType().GetField(name, Any).GetValue(o), T)
     End Function
 
+    Function Open(Of T As {Form, New})() As T
+        Dim form As New T()
+        form.Show()
+        Application.DoEvents()
+        Return form
+    End Function
+
     Sub Click(form As Form, button As String)
         [Get](Of Button)(form, button).PerformClick()
         Application.DoEvents()
