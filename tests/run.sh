@@ -11,4 +11,6 @@ trap web/stop.sh EXIT
 export http_proxy=http://127.0.0.1:8099/ no_proxy=localhost,127.0.0.1
 export FONTCONFIG_FILE=$root/012_GDISample/src/fonts.conf
 runner=${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
-xvfb-run -a bash -c "mono '$runner' tests/Tests/bin/Tests.dll; a=\$?; mono '$runner' tests/VBTests/bin/VBTests.dll || exit 1; exit \$a"
+# -noreset: Windows Forms under Mono closes a first display connection and opens the next at once;
+# a server resetting after its last client left would make that open fail now and then.
+xvfb-run -a -s "-screen 0 1280x1024x8 -noreset" bash -c "mono '$runner' tests/Tests/bin/Tests.dll; a=\$?; mono '$runner' tests/VBTests/bin/VBTests.dll || exit 1; exit \$a"

@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
 # Starts the web host on http://localhost/ (/GPS, /Meteo, /WebServicesP2) and the stand-in for the
-# two outside sites that WebServicesP2 reads. Build first (dotnet build MeteoTracker.sln).
+# two outside sites that WebServicesP2 reads. Build first (dotnet build MeteoTracker.slnx).
 set -euo pipefail
 root=$(cd "$(dirname "$0")/.." && pwd)
 run=$root/web/run
