@@ -8,8 +8,7 @@ public class ExcComponentTests
     [InlineData("Button2")]
     public void ButtonShowsTheComponentsException(string button)
     {
-        TestExcComponentVB.Form1 form = new TestExcComponentVB.Form1();
-        form.Show();
+        TestExcComponentVB.Form1 form = Ui.Open<TestExcComponentVB.Form1>();
         try
         {
             Assert.Equal("External component has thrown an exception.", Ui.MessageBoxText(() => Ui.Click(form, button)));

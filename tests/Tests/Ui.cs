@@ -17,6 +17,14 @@ static class Ui
         return (T)(p != null ? p.GetValue(o) : o.GetType().GetField(name, Any).GetValue(o));
     }
 
+    public static T Open<T>() where T : Form, new()
+    {
+        T form = new T();
+        form.Show();
+        Application.DoEvents();
+        return form;
+    }
+
     public static void Click(Form form, string button)
     {
         Get<Button>(form, button).PerformClick();

@@ -4,20 +4,12 @@ using Xunit;
 
 public class VBThreadTests
 {
-    static VBThread.Form1 Open()
-    {
-        VBThread.Form1 form = new VBThread.Form1();
-        form.Show();
-        Application.DoEvents();
-        return form;
-    }
-
     static string Label(Form form, string name) { return Ui.Get<Label>(form, name).Text; }
 
     [Fact]
     public void StartCountsSuspendResumeAndStop()
     {
-        VBThread.Form1 form = Open();
+        VBThread.Form1 form = Ui.Open<VBThread.Form1>();
         try
         {
             Ui.Click(form, "Button1");
@@ -53,7 +45,7 @@ public class VBThreadTests
     [Fact]
     public void SetDataThenGetDataShowsEachValue()
     {
-        VBThread.Form1 form = Open();
+        VBThread.Form1 form = Ui.Open<VBThread.Form1>();
         try
         {
             Ui.Click(form, "Button3");
