@@ -59,6 +59,9 @@ Public Class Form1
     Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         For Counter As Single = 1 To 0 Step -0.1
             Me.Opacity = CDbl(Counter)
+            ' Each step is repainted and held so that the fade-out is seen.
+            Me.Refresh()
+            System.Threading.Thread.Sleep(100)
         Next
     End Sub
 End Class

@@ -399,15 +399,22 @@ namespace VBThread
 			l = 0;
 			do
 			{
-				Label1.Text = "Thread itération " + System.Convert.ToString(l);
-				Label1.Refresh();
+				// Controls belong to the UI thread, so the label is written there through Invoke.
+				Invoke(new MethodInvoker(delegate
+				{
+					Label1.Text = "Thread itération " + System.Convert.ToString(l);
+					Label1.Refresh();
+				}));
 				Thread.Sleep(50);
 				l++;
 			} while ((l <= 1000000));
-			Label1.Text = "Exiting Thread";
 			// Start is re-enabled here only when the loop ends normally. After an abort this line
 			// is never reached.
-			Button1.Enabled = true;
+			Invoke(new MethodInvoker(delegate
+			{
+				Label1.Text = "Exiting Thread";
+				Button1.Enabled = true;
+			}));
 		}
 		private void Button1_Click(System.Object sender, System.EventArgs e)
 		{
@@ -431,7 +438,10 @@ namespace VBThread
 			if (!(t == null))
 			{
 				// A new Thread is a foreground thread by default, so it would keep the process
-				// alive after the window closes unless it is aborted here.
+				// alive after the window closes unless it is aborted here. A suspended thread
+				// cannot be aborted, so it is resumed first.
+				if ((t.ThreadState & (System.Threading.ThreadState.Suspended | System.Threading.ThreadState.SuspendRequested)) != 0)
+					t.Resume();
 				t.Abort();
 			}
 		}
@@ -453,7 +463,9 @@ namespace VBThread
 		{
 			if (!(t == null))
 			{
-				t.Suspend();
+				// A thread whose loop has ended cannot be suspended; its state is shown as it is.
+				if (t.IsAlive)
+					t.Suspend();
 				Label2.Text = "ThreadState : " + System.Convert.ToString(t.ThreadState);
 			}
 		}
@@ -469,6 +481,9 @@ namespace VBThread
 				}
 				else
 				{
+					// A suspended thread cannot be aborted, so it is resumed first.
+					if ((t.ThreadState & (System.Threading.ThreadState.Suspended | System.Threading.ThreadState.SuspendRequested)) != 0)
+						t.Resume();
 					t.Abort();
 					// Clearing the field turns later State, Suspend, Resume and Stop clicks into
 					// no-ops, and makes closing the window skip Abort.

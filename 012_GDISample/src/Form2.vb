@@ -136,6 +136,7 @@ Public Class Form2
                 Dim l As New LinearGradientBrush(rectForm, Color.Red, Color.Blue, LinearGradientMode.Horizontal)
 
                 g.FillRectangle(l, rectForm)
+                l.Dispose()
             Case eBackground.TextGradient
                 g.DrawString("VB.NET", bigF, bigB, x, y)
             Case eBackground.TextBitmap
@@ -147,6 +148,9 @@ Public Class Form2
                 g.RotateTransform(60)
                 g.DrawString("VB.NET", bigF, bmpB, x + 120, y - 400)
         End Select
+        bigF.Dispose()
+        bigB.Dispose()
+        bmpB.Dispose()
     End Sub
 
     Private Sub Button6_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button6.Click
@@ -182,8 +186,14 @@ Public Class Form2
         strFormat.Alignment = StringAlignment.Center
         strFormat.LineAlignment = StringAlignment.Center
         ' The ForeColor copy, offset by 1 pixel, shows as a shadow under the white text.
-        g.DrawString(CType(sender, Button).Text, Me.Font, New SolidBrush(Me.ForeColor), (r1.Width / 2) + 1, (r1.Height / 2) + 1, strFormat)
-        g.DrawString(CType(sender, Button).Text, Me.Font, New SolidBrush(Color.White), r1.Width / 2, r1.Height / 2, strFormat)
+        Dim shadowB As New SolidBrush(Me.ForeColor)
+        Dim whiteB As New SolidBrush(Color.White)
+        g.DrawString(CType(sender, Button).Text, Me.Font, shadowB, (r1.Width / 2) + 1, (r1.Height / 2) + 1, strFormat)
+        g.DrawString(CType(sender, Button).Text, Me.Font, whiteB, r1.Width / 2, r1.Height / 2, strFormat)
+        b.Dispose()
+        strFormat.Dispose()
+        shadowB.Dispose()
+        whiteB.Dispose()
     End Sub
 
     Private Sub customButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles customButton.Click

@@ -38,6 +38,7 @@ namespace gps
 			// read.
 			reader.XmlResolver = null;
 			GPSds.ReadXml(reader);
+			reader.Close();
 			string locvalue = GPSds.Tables["Format"].Rows[0]["NumberDecimalSeparator"].ToString();
 			// Numbers in the data file are parsed with the decimal separator named in its first
 			// Format row, so parsing does not depend on the server's regional settings.
@@ -87,7 +88,7 @@ namespace gps
 					godzilla.Coord.Longitude = Convert.ToDouble(GPSds.Tables["GPS"].DefaultView[0]["Lon"], locCulture);
 					godzilla.Coord.Latitude = Convert.ToDouble(GPSds.Tables["GPS"].DefaultView[0]["Lat"], locCulture);
 					string FormattedData = string.Format("{0} {1}\n", godzilla.Coord.ZipCode, godzilla.Ville);
-					string FormattedHTMLData = string.Format("<table borer=0><br><td><b>{0} {1}</b></td><td></td></tr>", godzilla.Coord.ZipCode, godzilla.Ville);
+					string FormattedHTMLData = string.Format("<table borer=0><tr><td><b>{0} {1}</b></td><td></td></tr>", godzilla.Coord.ZipCode, godzilla.Ville);
 					FormattedData += string.Format("Longitude : {0}\n", godzilla.Coord.Longitude.ToString());
 					FormattedHTMLData += string.Format("<tr><td>Longitude : </td><td>{0}</td></tr>", godzilla.Coord.Longitude.ToString());
 					FormattedData += string.Format("Latitude : {0}\n", godzilla.Coord.Latitude.ToString());

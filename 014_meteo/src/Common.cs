@@ -75,6 +75,7 @@ namespace meteo
             // With no resolver, external entities and DTD references in the file are not fetched.
             reader.XmlResolver = null;
             Meteods.ReadXml(reader);
+            reader.Close();
             string DecimalSeparator = Meteods.Tables["Format"].Rows[0]["NumberDecimalSeparator"].ToString();
             locCulture = System.Globalization.CultureInfo.CreateSpecificCulture("en-US");
             locCulture.NumberFormat.NumberDecimalSeparator = DecimalSeparator;
@@ -128,6 +129,7 @@ namespace meteo
                     // file is missing, the Bitmap constructor throws.
                     Bitmap bm = new Bitmap(m_ImgPath + Meteods.Tables["Météo"].DefaultView[0]["CodeReg"].ToString() + "NTPP0PM.jpg");
                     PointMeteo.WeatherMap = BitmapToBase64(ref bm);
+                    bm.Dispose();
                 }
 
                 return PointMeteo;
@@ -186,6 +188,7 @@ namespace meteo
                         {
                             bm = new Bitmap(m_ImgPath + drow["CodeReg"].ToString() + "NTPP0PM.jpg");
                             PointMeteo.WeatherMap = BitmapToBase64(ref bm);
+                            bm.Dispose();
                         }
                     }
                 }
@@ -209,6 +212,7 @@ namespace meteo
                     string Picture;
                     System.Drawing.Bitmap bm = new System.Drawing.Bitmap(m_ImgPath + Meteods.Tables["Météo"].DefaultView[0]["CodeReg"].ToString() + "NTPP0PM.jpg");
                     Picture = BitmapToBase64(ref bm);
+                    bm.Dispose();
                     return Picture;
                 }
             }

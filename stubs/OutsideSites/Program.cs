@@ -47,16 +47,19 @@ class Program
     }
 
     // Fields: code, region, min, max, morning and afternoon sky, then six times (sun rise, noon,
-    // set; moon rise, transit, set).
+    // set; moon rise, transit, set). An empty field is left out of the page.
     static string WeatherPage(string[] f)
     {
         var html = new StringBuilder("<html><body>\n<p>Région <A HREF=\"/region.asp\">" + f[1] + "</A></p>\n");
-        html.Append("<table><tr><td>Demain</td><td><b>" + f[2] + "</b></td><td><b>" + f[3] + "</b></td></tr>\n");
+        html.Append("<table><tr><td>Demain</td>");
+        for (int i = 2; i <= 3; i++)
+            if (f[i] != "") html.Append("<td><b>" + f[i] + "</b></td>");
+        html.Append("</tr>\n");
         for (int i = 4; i <= 5; i++)
-            html.Append("<tr><td width=\"54\">\n<div align=\"center\">" + f[i] + "</div></td></tr>\n");
+            if (f[i] != "") html.Append("<tr><td width=\"54\">\n<div align=\"center\">" + f[i] + "</div></td></tr>\n");
         html.Append("</table>\n<table>\n");
         for (int i = 6; i <= 11; i++)
-            html.Append("<tr><td><font size=\"-2\">" + f[i] + "</font></td></tr>\n");
+            if (f[i] != "") html.Append("<tr><td><font size=\"-2\">" + f[i] + "</font></td></tr>\n");
         return html.Append("</table>\n</body></html>\n").ToString();
     }
 }

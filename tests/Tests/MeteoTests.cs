@@ -1,4 +1,7 @@
 using System;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
 using Meteo_Tracker_CSharp.meteo;
 using Xunit;
 
@@ -6,6 +9,16 @@ using Xunit;
 public class MeteoTests
 {
     readonly MeteoInfo meteo = new MeteoInfo();
+
+    // How many handles the web host (web/run/fastcgi.pid) holds open on a file of that name.
+    static int HostHandlesOn(string file)
+    {
+        string pid = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../web/run/fastcgi.pid")).Trim();
+        Process ls = Process.Start(new ProcessStartInfo("ls", "-l /proc/" + pid + "/fd") { UseShellExecute = false, RedirectStandardOutput = true });
+        string fds = ls.StandardOutput.ReadToEnd();
+        ls.WaitForExit();
+        return fds.Split('\n').Count(l => l.EndsWith("/" + file));
+    }
 
     [Fact]
     public void WeatherInfoAtAStationReturnsItsValuesAndMap()
@@ -19,6 +32,8 @@ public class MeteoTests
         Assert.StartsWith("<b>Matin</b><table border=0>", w.FormattedHTMLData);
         byte[] map = Convert.FromBase64String(w.WeatherMap);
         Assert.Equal(new byte[] { 0xFF, 0xD8 }, new[] { map[0], map[1] });
+        // The data file is closed once it is read.
+        Assert.Equal(0, HostHandlesOn("Meteo.xml"));
     }
 
     [Fact]

@@ -52,6 +52,11 @@ public class WebServicesP2Tests
         Assert.Equal("6°C 13°C Ensoleillé Ensoleillé", Child(m, "MIN") + " " + Child(m, "MAX") + " " + Child(m, "NebAM") + " " + Child(m, "NebPM"));
         Assert.Equal("07h59 17h00 09h41 19h36", Child(m, "LS") + " " + Child(m, "CS") + " " + Child(m, "LL") + " " + Child(m, "CL"));
         Assert.Equal("", Child(m, "Message"));
+
+        // A page with one temperature, one sky and three times: what it lacks stays "n.c".
+        m = Soap("ScreenScrapeASMX/Meteo.asmx", "GetMeteo", "<Ville>31555</Ville>");
+        Assert.Equal("4°C n.c Pluie n.c", Child(m, "MIN") + " " + Child(m, "MAX") + " " + Child(m, "NebAM") + " " + Child(m, "NebPM"));
+        Assert.Equal("08h20 16h58 n.c n.c", Child(m, "LS") + " " + Child(m, "CS") + " " + Child(m, "LL") + " " + Child(m, "CL"));
     }
 
     [Fact]

@@ -93,6 +93,8 @@ namespace WebServicesP2.ScreenScrapeASMX
 				// Encoding.Default decodes the page with the server's ANSI code page, which the
 				// accented group name in the region pattern relies on.
 				TexteHTML = new StreamReader(st, Encoding.Default).ReadToEnd();
+				// Closing the response stream hands the HTTP connection back.
+				st.Close();
 			}
 			catch(Exception e)
 			{
@@ -104,14 +106,16 @@ namespace WebServicesP2.ScreenScrapeASMX
 			//Récupération des températures (min et max demain)
 			Regex rTemp = new Regex(Patterns[0]);
 			matches = rTemp.Matches(TexteHTML);
-			// Only the first match is checked, so a page with exactly one temperature makes
-			// matches[1] throw.
+			// A value whose match is missing from the page keeps its placeholder.
 			if(matches.Count > 0)
 			{
 				Match m = matches[0];
 				Reponse.MIN = m.Groups["temp"].Value;
-				m = matches[1];
-				Reponse.MAX = m.Groups["temp"].Value;
+				if(matches.Count > 1)
+				{
+					m = matches[1];
+					Reponse.MAX = m.Groups["temp"].Value;
+				}
 			}
 
 			//Récupération des conditions (matin et après midi)
@@ -121,25 +125,36 @@ namespace WebServicesP2.ScreenScrapeASMX
 			{
 				Match m = matches[0];
 				Reponse.NebAM = m.Groups["Neb"].Value;
-				m = matches[1];
-				Reponse.NebPM = m.Groups["Neb"].Value;
+				if(matches.Count > 1)
+				{
+					m = matches[1];
+					Reponse.NebPM = m.Groups["Neb"].Value;
+				}
 			}
 
 			//Récupération des heures de Lever et coucher du soleil (Et de la lune)
 			Regex rHeures = new Regex(Patterns[2]);
 			matches = rHeures.Matches(TexteHTML);
-			// Indexes 0, 2, 3 and 5 are used, so at least six time matches are needed once any is
-			// found.
+			// Indexes 0, 2, 3 and 5 are used; each one the page lacks keeps its placeholder.
 			if(matches.Count > 0)
 			{
 				Match m = matches[0];
 				Reponse.LS = m.Groups["Heure"].Value;
-				m = matches[2];
-				Reponse.CS = m.Groups["Heure"].Value;
-				m = matches[3];
-				Reponse.LL = m.Groups["Heure"].Value;
-				m = matches[5];
-				Reponse.CL = m.Groups["Heure"].Value;
+				if(matches.Count > 2)
+				{
+					m = matches[2];
+					Reponse.CS = m.Groups["Heure"].Value;
+				}
+				if(matches.Count > 3)
+				{
+					m = matches[3];
+					Reponse.LL = m.Groups["Heure"].Value;
+				}
+				if(matches.Count > 5)
+				{
+					m = matches[5];
+					Reponse.CL = m.Groups["Heure"].Value;
+				}
 			}
 
 			//Recupération de la région
