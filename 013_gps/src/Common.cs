@@ -74,70 +74,70 @@ namespace gps
 		};
 
 		public GPSCenter GetGPSVille(string Ville) {
-			GPSCenter godzilla = new GPSCenter();
+			GPSCenter gpsCenter = new GPSCenter();
 
 			if (Ville != null && Ville != "") {
 				// Single quotes are doubled so a name such as L'Isle matches literally instead of
 				// ending the filter string.
 				GPSds.Tables["GPS"].DefaultView.RowFilter = string.Format("Nom='{0}'", Ville.Replace("'","''"));
 				if (GPSds.Tables["GPS"].DefaultView.Count > 0) {
-					godzilla.Ville = GPSds.Tables["GPS"].DefaultView[0]["Nom"].ToString();
-					godzilla.Departement = GPSds.Tables["GPS"].DefaultView[0]["Dept"].ToString();
-					godzilla.Region = GPSds.Tables["GPS"].DefaultView[0]["Reg"].ToString();
-					godzilla.Coord.ZipCode = GPSds.Tables["GPS"].DefaultView[0]["CP"].ToString();
-					godzilla.Coord.Longitude = Convert.ToDouble(GPSds.Tables["GPS"].DefaultView[0]["Lon"], locCulture);
-					godzilla.Coord.Latitude = Convert.ToDouble(GPSds.Tables["GPS"].DefaultView[0]["Lat"], locCulture);
-					string FormattedData = string.Format("{0} {1}\n", godzilla.Coord.ZipCode, godzilla.Ville);
-					string FormattedHTMLData = string.Format("<table borer=0><tr><td><b>{0} {1}</b></td><td></td></tr>", godzilla.Coord.ZipCode, godzilla.Ville);
-					FormattedData += string.Format("Longitude : {0}\n", godzilla.Coord.Longitude.ToString());
-					FormattedHTMLData += string.Format("<tr><td>Longitude : </td><td>{0}</td></tr>", godzilla.Coord.Longitude.ToString());
-					FormattedData += string.Format("Latitude : {0}\n", godzilla.Coord.Latitude.ToString());
-					FormattedHTMLData += string.Format("<tr><td>Latitude : </td><td>{0}</td></tr>", godzilla.Coord.Latitude.ToString());
-					FormattedData += string.Format("Département : {0}\n", godzilla.Departement);
-					FormattedHTMLData += string.Format("<tr><td>Département : </td><td>{0}</td></tr>", godzilla.Departement);
-					FormattedData += string.Format("Région : {0}\n", godzilla.Region);
-					FormattedHTMLData += string.Format("<tr><td>Région : </td><td>{0}</td></tr></table>", godzilla.Region);
-					godzilla.FormattedData = FormattedData;
-					godzilla.FormattedHTMLData = FormattedHTMLData;
-					return godzilla;
+					gpsCenter.Ville = GPSds.Tables["GPS"].DefaultView[0]["Nom"].ToString();
+					gpsCenter.Departement = GPSds.Tables["GPS"].DefaultView[0]["Dept"].ToString();
+					gpsCenter.Region = GPSds.Tables["GPS"].DefaultView[0]["Reg"].ToString();
+					gpsCenter.Coord.ZipCode = GPSds.Tables["GPS"].DefaultView[0]["CP"].ToString();
+					gpsCenter.Coord.Longitude = Convert.ToDouble(GPSds.Tables["GPS"].DefaultView[0]["Lon"], locCulture);
+					gpsCenter.Coord.Latitude = Convert.ToDouble(GPSds.Tables["GPS"].DefaultView[0]["Lat"], locCulture);
+					string FormattedData = string.Format("{0} {1}\n", gpsCenter.Coord.ZipCode, gpsCenter.Ville);
+					string FormattedHTMLData = string.Format("<table borer=0><tr><td><b>{0} {1}</b></td><td></td></tr>", gpsCenter.Coord.ZipCode, gpsCenter.Ville);
+					FormattedData += string.Format("Longitude : {0}\n", gpsCenter.Coord.Longitude.ToString());
+					FormattedHTMLData += string.Format("<tr><td>Longitude : </td><td>{0}</td></tr>", gpsCenter.Coord.Longitude.ToString());
+					FormattedData += string.Format("Latitude : {0}\n", gpsCenter.Coord.Latitude.ToString());
+					FormattedHTMLData += string.Format("<tr><td>Latitude : </td><td>{0}</td></tr>", gpsCenter.Coord.Latitude.ToString());
+					FormattedData += string.Format("Département : {0}\n", gpsCenter.Departement);
+					FormattedHTMLData += string.Format("<tr><td>Département : </td><td>{0}</td></tr>", gpsCenter.Departement);
+					FormattedData += string.Format("Région : {0}\n", gpsCenter.Region);
+					FormattedHTMLData += string.Format("<tr><td>Région : </td><td>{0}</td></tr></table>", gpsCenter.Region);
+					gpsCenter.FormattedData = FormattedData;
+					gpsCenter.FormattedHTMLData = FormattedHTMLData;
+					return gpsCenter;
 				}
 				else {
-					godzilla.Ville = Ville;
-					godzilla.FormattedData = string.Format("La ville {0} n'est pas répertoriée dans notre base.",Ville);
+					gpsCenter.Ville = Ville;
+					gpsCenter.FormattedData = string.Format("La ville {0} n'est pas répertoriée dans notre base.",Ville);
 					// The unknown name is HTML-encoded here, while the text version carries it
 					// unchanged.
-					godzilla.FormattedHTMLData = string.Format("La ville {0} n'est pas répertoriée dans notre base.", HttpUtility.HtmlEncode(Ville)) + "<br>";
-					godzilla.FormattedData += "\n";
-					return godzilla;
+					gpsCenter.FormattedHTMLData = string.Format("La ville {0} n'est pas répertoriée dans notre base.", HttpUtility.HtmlEncode(Ville)) + "<br>";
+					gpsCenter.FormattedData += "\n";
+					return gpsCenter;
 				}
 			}
 			// A null or empty name gets only this message; Ville, the coordinates and
 			// FormattedHTMLData are left unset.
-			godzilla.FormattedData = "La ville n'a pas été précisée.";
-			return godzilla;
+			gpsCenter.FormattedData = "La ville n'a pas été précisée.";
+			return gpsCenter;
 		}
 
 		public GPSCenter GetGPSLonLat(double Longitude, double Latitude) {
-			GPSCenter godzilla = new GPSCenter();
+			GPSCenter gpsCenter = new GPSCenter();
 
 			// This finds only rows whose coordinates equal the arguments exactly, compared as text in
 			// the file's own number form (the columns are text); any other point drops through to
 			// the nearest-town search.
 			GPSds.Tables["GPS"].DefaultView.RowFilter = string.Format("Lon='{0}' and Lat='{1}'", Longitude, Latitude);
 			if (GPSds.Tables["GPS"].DefaultView.Count > 0) {
-				godzilla.Ville = GPSds.Tables["GPS"].DefaultView[0]["Nom"].ToString();
-				godzilla.Departement = GPSds.Tables["GPS"].DefaultView[0]["Dept"].ToString();
-				godzilla.Region = GPSds.Tables["GPS"].DefaultView[0]["Reg"].ToString();
-				godzilla.Coord.ZipCode = GPSds.Tables["GPS"].DefaultView[0]["CP"].ToString();
-				godzilla.Coord.Latitude = Convert.ToDouble(GPSds.Tables["GPS"].DefaultView[0]["Lat"], locCulture);
-				godzilla.Coord.Longitude = Convert.ToDouble(GPSds.Tables["GPS"].DefaultView[0]["Lon"], locCulture);
-				string FormattedData = string.Format("{0} {1}\n", godzilla.Coord.ZipCode, godzilla.Ville);
-				FormattedData += string.Format("Longitude : {0}\n", godzilla.Coord.Longitude.ToString());
-				FormattedData += string.Format("Latitude : {0}\n", godzilla.Coord.Latitude.ToString());
-				FormattedData += string.Format("Département : {0}\n", godzilla.Departement);
-				FormattedData += string.Format("Région : {0}\n", godzilla.Region);
-				godzilla.FormattedData = FormattedData;
-				return godzilla;
+				gpsCenter.Ville = GPSds.Tables["GPS"].DefaultView[0]["Nom"].ToString();
+				gpsCenter.Departement = GPSds.Tables["GPS"].DefaultView[0]["Dept"].ToString();
+				gpsCenter.Region = GPSds.Tables["GPS"].DefaultView[0]["Reg"].ToString();
+				gpsCenter.Coord.ZipCode = GPSds.Tables["GPS"].DefaultView[0]["CP"].ToString();
+				gpsCenter.Coord.Latitude = Convert.ToDouble(GPSds.Tables["GPS"].DefaultView[0]["Lat"], locCulture);
+				gpsCenter.Coord.Longitude = Convert.ToDouble(GPSds.Tables["GPS"].DefaultView[0]["Lon"], locCulture);
+				string FormattedData = string.Format("{0} {1}\n", gpsCenter.Coord.ZipCode, gpsCenter.Ville);
+				FormattedData += string.Format("Longitude : {0}\n", gpsCenter.Coord.Longitude.ToString());
+				FormattedData += string.Format("Latitude : {0}\n", gpsCenter.Coord.Latitude.ToString());
+				FormattedData += string.Format("Département : {0}\n", gpsCenter.Departement);
+				FormattedData += string.Format("Région : {0}\n", gpsCenter.Region);
+				gpsCenter.FormattedData = FormattedData;
+				return gpsCenter;
 			}
 
 			double ur_lat = Latitude * Math.PI / 180;
@@ -159,22 +159,22 @@ namespace gps
 				// The strict comparison keeps the first row met when two towns are equally near.
 				if (dist < mindist) {          
 					mindist = dist;
-					godzilla.Ville = dr["Nom"].ToString();
-					godzilla.Departement = dr["Dept"].ToString();
-					godzilla.Region = dr["Reg"].ToString();
-					godzilla.Coord.ZipCode = dr["CP"].ToString();
-					godzilla.Coord.Latitude = Convert.ToDouble(dr["Lat"], locCulture);
-					godzilla.Coord.Longitude = Convert.ToDouble(dr["Lon"], locCulture);
-					string FormattedData = string.Format("{0} {1}\n", godzilla.Coord.ZipCode, godzilla.Ville);
-					FormattedData += string.Format("Longitude : {0}\n", godzilla.Coord.Longitude.ToString());
-					FormattedData += string.Format("Latitude : {0}\n", godzilla.Coord.Latitude.ToString());
-					FormattedData += string.Format("Département : {0}\n", godzilla.Departement);
-					FormattedData += string.Format("Région : {0}\n", godzilla.Region);
-					godzilla.FormattedData = FormattedData;
+					gpsCenter.Ville = dr["Nom"].ToString();
+					gpsCenter.Departement = dr["Dept"].ToString();
+					gpsCenter.Region = dr["Reg"].ToString();
+					gpsCenter.Coord.ZipCode = dr["CP"].ToString();
+					gpsCenter.Coord.Latitude = Convert.ToDouble(dr["Lat"], locCulture);
+					gpsCenter.Coord.Longitude = Convert.ToDouble(dr["Lon"], locCulture);
+					string FormattedData = string.Format("{0} {1}\n", gpsCenter.Coord.ZipCode, gpsCenter.Ville);
+					FormattedData += string.Format("Longitude : {0}\n", gpsCenter.Coord.Longitude.ToString());
+					FormattedData += string.Format("Latitude : {0}\n", gpsCenter.Coord.Latitude.ToString());
+					FormattedData += string.Format("Département : {0}\n", gpsCenter.Departement);
+					FormattedData += string.Format("Région : {0}\n", gpsCenter.Region);
+					gpsCenter.FormattedData = FormattedData;
 				}
 			}
 			// With an empty table, an object with no town and zeroed coordinates is returned.
-			return godzilla;
+			return gpsCenter;
 		}
 
 		

@@ -34,14 +34,14 @@ namespace gps {
 
 		[WebMethod(Description="Recherche les coordonnées GPS à partir d'un nom de ville.")]  
 		public Common.GPSCenter DonneesGPSVille(string Ville)  {  
-			Common.GPSCenter godzilla = cmn.GetGPSVille(Ville);
-			return godzilla;  
+			Common.GPSCenter gpsCenter = cmn.GetGPSVille(Ville);
+			return gpsCenter;  
 		}
 
 		[WebMethod(Description="Recherche le nom d'une ville à partir de sa Longitude et sa Latitude.")]  
 		public Common.GPSCenter DonneesGPSLonLat(double Longitude, double Latitude)  {  
-			Common.GPSCenter godzilla = cmn.GetGPSLonLat(Longitude,Latitude);
-			return godzilla;  
+			Common.GPSCenter gpsCenter = cmn.GetGPSLonLat(Longitude,Latitude);
+			return gpsCenter;  
 		}
 	}
 }
