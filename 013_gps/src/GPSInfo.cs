@@ -28,20 +28,17 @@ namespace gps {
 
 		[WebMethod(Description="Renvoi de la liste des villes connues par le service GPS.")]
 		public ArrayList ListeVilles() {
-			ArrayList ListeVilles = cmn.ListeVilles();
-			return ListeVilles;
+			return cmn.ListeVilles();
 		}
 
 		[WebMethod(Description="Recherche les coordonnées GPS à partir d'un nom de ville.")]  
 		public Common.GPSCenter DonneesGPSVille(string Ville)  {  
-			Common.GPSCenter gpsCenter = cmn.GetGPSVille(Ville);
-			return gpsCenter;  
+			return cmn.GetGPSVille(Ville);
 		}
 
 		[WebMethod(Description="Recherche le nom d'une ville à partir de sa Longitude et sa Latitude.")]  
 		public Common.GPSCenter DonneesGPSLonLat(double Longitude, double Latitude)  {  
-			Common.GPSCenter gpsCenter = cmn.GetGPSLonLat(Longitude,Latitude);
-			return gpsCenter;  
+			return cmn.GetGPSLonLat(Longitude,Latitude);
 		}
 	}
 }

@@ -44,15 +44,13 @@ namespace meteo
         [WebMethod(Description = "Récupérations des informations météorologiques à partir d'une Longitude et d'une Latitude.")]
         public Common.MeteoCenter WeatherInfo(double Longitude, double Latitude,bool ReturnMap)
         {
-            Common.MeteoCenter oInfo = cmn.GetMeteoLonLat(Longitude, Latitude, ReturnMap);
-            return oInfo;
+            return cmn.GetMeteoLonLat(Longitude, Latitude, ReturnMap);
         }
 
         [WebMethod(Description = "Récupération de la carte météorologique associée au lieu défini par sa Longitude et sa Latitude.")]
         public string GetMap(double Longitude, double Latitude)
         {
-            string Carte = cmn.GetPictureLonLat(Longitude, Latitude);
-            return Carte;
+            return cmn.GetPictureLonLat(Longitude, Latitude);
         }
     }
 }
