@@ -17,16 +17,14 @@ namespace LibB
         /// </summary>
         public string TestB()
         {
-            string chaine = m_chaineB + " " + m_cptB.ToString();
-            return chaine;
+            return m_chaineB + " " + m_cptB.ToString();
         }
 
         public int CptB
         {
             get
             {
-                int retVal = m_cptB;
-                return retVal;
+                return m_cptB;
             }
 
             set
@@ -38,8 +36,7 @@ namespace LibB
         {
             get
             {
-                string retVal = m_chaineB;
-                return retVal;
+                return m_chaineB;
             }
 
             set

@@ -25,15 +25,13 @@ namespace LibA {
         public string TestA() {
             // With the constructor defaults this returns "InitialA 8263"; a null ChaineA
             // concatenates as empty, giving " 8263".
-            string Retour = m_chaineA + " " + m_cptA.ToString();
-            return Retour;
+            return m_chaineA + " " + m_cptA.ToString();
         }
 
         public Int32 CptA {
             get
             {
-                Int32 myCpt = m_cptA;
-                return myCpt;
+                return m_cptA;
             }
             set
             {
@@ -45,8 +43,7 @@ namespace LibA {
         {
             get
             {
-                string myChaine = m_chaineA;
-                return myChaine;
+                return m_chaineA;
             }
             set
             {
