@@ -152,8 +152,7 @@ namespace TestExcComponentVB
 				// runtime error state matches this catch; ClearProjectError below resets it, so
 				// the two calls must stay paired.
 				ProjectData.SetProjectError(ee);
-				Exception exc = ee;
-				Interaction.MsgBox(exc.Message, MsgBoxStyle.OkOnly, null);
+				Interaction.MsgBox(ee.Message, MsgBoxStyle.OkOnly, null);
 				ProjectData.ClearProjectError();
 			}
 		}
