@@ -23,7 +23,7 @@ Public Class Form1
         ' once the GPS service has answered.
         Me.ComboBox1.DataSource = objGPS.ListeVilles
         For Counter As Single = 0 To 1.1 Step 0.1
-            Me.Opacity = CDbl(Counter)
+            Me.Opacity = Counter
             ' The loop runs on the UI thread; DoEvents lets the window repaint at each opacity
             ' step, otherwise only the final value would be seen.
             System.Windows.Forms.Application.DoEvents()
@@ -58,7 +58,7 @@ Public Class Form1
 
     Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         For Counter As Single = 1 To 0 Step -0.1
-            Me.Opacity = CDbl(Counter)
+            Me.Opacity = Counter
             ' Each step is repainted and held so that the fade-out is seen.
             Me.Refresh()
             System.Threading.Thread.Sleep(100)
