@@ -66,13 +66,13 @@ Public Class Form2
         If (regionView) Then
             Dim region_path As New Drawing2D.GraphicsPath
             Dim size As Integer = Me.ClientSize.Height
-            Dim diameter As Integer = 100
+            Dim ringWidth As Integer = 100
 
             ' Both ellipses go into one path. Under the default alternate fill mode the inner one
             ' becomes a hole, so the window is a ring. With a height of 400, the outer ellipse is
             ' 400x400 and the inner one sits at (100,100) at 200x200.
             region_path.AddEllipse(0, 0, size, size)
-            region_path.AddEllipse(diameter, diameter, size - (diameter * 2), size - (diameter * 2))
+            region_path.AddEllipse(ringWidth, ringWidth, size - (ringWidth * 2), size - (ringWidth * 2))
             Me.Region = New Region(region_path)
         Else
             ' Nothing returns the window to its normal rectangle.
