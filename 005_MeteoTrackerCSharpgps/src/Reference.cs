@@ -93,8 +93,8 @@ namespace Meteo_Tracker_CSharp.gps {
         
         /// <remarks/>
         public GPSCenter EndDonneesGPSLonLat(System.IAsyncResult asyncResult) {
-            // Returns null-free casting only if the response holds a GPSCenter; a nil element
-            // yields null, which callers must check before reading Coord.
+            // The cast fails unless the response holds a GPSCenter; a nil element yields null,
+            // which callers must check before reading Coord.
             object[] results = this.EndInvoke(asyncResult);
             return ((GPSCenter)(results[0]));
         }
