@@ -27,8 +27,7 @@ namespace WebServicesP2.Sessions.Client
 
             // Without a container the proxy drops the session cookie, and each call would start a
             // fresh service session.
-            CookieContainer cookieContainer = new CookieContainer();
-            sessionService.CookieContainer = cookieContainer;
+            sessionService.CookieContainer = new CookieContainer();
 
             CookieCollection cookies = new CookieCollection();
             Cookie sessionCookie;
