@@ -438,12 +438,17 @@ namespace VBThread
 			if (!(t == null))
 			{
 				// A new Thread is a foreground thread by default, so it would keep the process
-				// alive after the window closes unless it is aborted here. A suspended thread
-				// cannot be aborted, so it is resumed first.
-				if ((t.ThreadState & (System.Threading.ThreadState.Suspended | System.Threading.ThreadState.SuspendRequested)) != 0)
-					t.Resume();
+				// alive after the window closes unless it is aborted here.
+				ResumeIfSuspended();
 				t.Abort();
 			}
+		}
+
+		// A suspended thread cannot be aborted, so Close and Stop resume it first.
+		private void ResumeIfSuspended()
+		{
+			if ((t.ThreadState & (System.Threading.ThreadState.Suspended | System.Threading.ThreadState.SuspendRequested)) != 0)
+				t.Resume();
 		}
 
 		private void Button2_Click(System.Object sender, System.EventArgs e)
@@ -481,9 +486,7 @@ namespace VBThread
 				}
 				else
 				{
-					// A suspended thread cannot be aborted, so it is resumed first.
-					if ((t.ThreadState & (System.Threading.ThreadState.Suspended | System.Threading.ThreadState.SuspendRequested)) != 0)
-						t.Resume();
+					ResumeIfSuspended();
 					t.Abort();
 					// Clearing the field turns later State, Suspend, Resume and Stop clicks into
 					// no-ops, and makes closing the window skip Abort.
